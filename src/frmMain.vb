@@ -213,7 +213,7 @@ Public Class frmMain
         ' *                                                                                 *
         ' ***********************************************************************************
 
-        GetFileName = Mid(SourcePath, InStrRev(SourcePath, "\") + 1, Len(SourcePath) - InStrRev(SourcePath, "\"))
+        GetFileName = Mid(SourcePath, InStrRev(SourcePath, IO.Path.DirectorySeparatorChar) + 1, Len(SourcePath) - InStrRev(SourcePath, IO.Path.DirectorySeparatorChar))
 
     End Function
 
@@ -232,7 +232,7 @@ Public Class frmMain
         ' *                                                                                 *
         ' ***********************************************************************************
 
-        GetFilePath = Mid(SourcePath, 1, InStrRev(SourcePath, "\"))
+        GetFilePath = Mid(SourcePath, 1, InStrRev(SourcePath, IO.Path.DirectorySeparatorChar))
     End Function
 
 End Class

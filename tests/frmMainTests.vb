@@ -1,9 +1,14 @@
 Imports System.Text
 
-Public Class ConvertTests
+Public Class frmMainTests
+    Implements IDisposable
 
     Private Shared ReadOnly Sjis As Encoding = Encoding.GetEncoding("shift_jis")
     Private ReadOnly Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If IO.Directory.Exists(Folder) Then IO.Directory.Delete(Folder, True)
+    End Sub
 
     ' 一行ずつ CRLF で区切った Shift_JIS のファイルを作る
     Private Function WriteLines(ByVal name As String, ByVal ParamArray lines() As String) As String

@@ -44,7 +44,7 @@ Public Class frmMain
 
             For x = 1 To str2.Length - 1
                 str3 = Split(str2(x), Chr(&H1))
-                If str3(1) = filename Then
+                If str3.Length > 2 AndAlso str3(1) = filename Then
                     lblStatus.Text = "スレッド タイトル: " & str3(2)
                     Exit For
                 End If
@@ -118,7 +118,7 @@ Public Class frmMain
 
         For x = 1 To str2.Length - 1
             str3 = Split(str2(x), Chr(&H1))
-            If str3(1) = filename Then
+            If str3.Length > 2 AndAlso str3(1) = filename Then
                 Title = str3(2)
                 Exit For
             End If

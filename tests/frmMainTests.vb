@@ -64,6 +64,11 @@ Public Class frmMainTests
             Assert.Equal(1, Choose(form.btnSourceRef, source))
             Assert.Equal(source, form.txtSourcePath.Text)
             Assert.Equal("スレッド タイトル: テスト スレッド", form.lblStatus.Text)
+
+            ' folder.idx にない dat も選べる
+            Dim other As String = WriteLines("1200000002.dat", "花子<><>2003/02/09 10:00<>本文<>")
+            Assert.Equal(1, Choose(form.btnSourceRef, other))
+            Assert.Equal(other, form.txtSourcePath.Text)
         End Using
     End Sub
 
@@ -92,6 +97,15 @@ Public Class frmMainTests
             Assert.Contains("<dt>2 名前：<font color=""forestgreen""><b> 太郎 </b></font> 投稿日： 2003/02/07 12:05<br><dd>本文その二<br>", html)
             Assert.DoesNotContain("<dt>3", html)
             Assert.Equal(100, form.ProgressBar1.Value)
+            Assert.Equal("完了", form.lblStatus.Text)
+
+            ' folder.idx にない dat: タイトルなしで書く
+            form.txtSourcePath.Text = WriteLines("1200000002.dat", "花子<><>2003/02/09 10:00<>本文<>")
+            form.txtToPath.Text = Folder & "/other.html"
+            Assert.Equal(0, Answer(form.btnStart, DialogResult.OK))
+            html = IO.File.ReadAllText(Folder & "/other.html", Sjis)
+            Assert.Contains("<title></title>", html)
+            Assert.Contains("<dt>1 名前：<font color=""forestgreen""><b> 花子 </b></font>", html)
             Assert.Equal("完了", form.lblStatus.Text)
         End Using
     End Sub

@@ -133,67 +133,69 @@ Public Class frmMain
 
         file3 = FreeFile()
 
-        FileOpen(file3, ToPath, OpenMode.Output)
+        Try
+            FileOpen(file3, ToPath, OpenMode.Output)
 
-        lblStatus.Text = "Head 領域を書き込み中..."
-        Application.DoEvents()
+            lblStatus.Text = "Head 領域を書き込み中..."
+            Application.DoEvents()
 
-        ' ------------------------------------------
-        ' [1.HEADERの作成]
-        Dim preStr As String
+            ' ------------------------------------------
+            ' [1.HEADERの作成]
+            Dim preStr As String
 
-        preStr = "<html lang=""ja""><head>" & vbNewLine & _
-                  "<meta http-equiv=""Content-type"" content=""text/html; charset=Shift_JIS"">" & vbNewLine & _
-                  "<title>" & Title & "</title></head>" & vbNewLine
+            preStr = "<html lang=""ja""><head>" & vbNewLine & _
+                      "<meta http-equiv=""Content-type"" content=""text/html; charset=Shift_JIS"">" & vbNewLine & _
+                      "<title>" & Title & "</title></head>" & vbNewLine
 
-        Print(file3, preStr)
-        lblStatus.Text = "Body 領域を書き込み中..."
-        Application.DoEvents()
-        preStr = "<body TEXT=""#000000"" BGCOLOR=""#EFEFEF"" link=""#0000FF"" alink=""#FF0000"" vlink=""#660099"">" & vbNewLine & _
-                  "<a name=""top""></a>" & vbNewLine & _
-                  "<font size=+1 color=""#FF0000"">"
-        Print(file3, preStr)
-        preStr = Title & "</font>" & vbNewLine & _
-                  "<dl>" & vbNewLine & _
-                  "</dl>" & vbNewLine & _
-                  "<a name=" & Chr(&H22) & "new" & Chr(&H22) & "></a>" & vbNewLine & vbNewLine & _
-        "<dl>" & vbNewLine
+            Print(file3, preStr)
+            lblStatus.Text = "Body 領域を書き込み中..."
+            Application.DoEvents()
+            preStr = "<body TEXT=""#000000"" BGCOLOR=""#EFEFEF"" link=""#0000FF"" alink=""#FF0000"" vlink=""#660099"">" & vbNewLine & _
+                      "<a name=""top""></a>" & vbNewLine & _
+                      "<font size=+1 color=""#FF0000"">"
+            Print(file3, preStr)
+            preStr = Title & "</font>" & vbNewLine & _
+                      "<dl>" & vbNewLine & _
+                      "</dl>" & vbNewLine & _
+                      "<a name=" & Chr(&H22) & "new" & Chr(&H22) & "></a>" & vbNewLine & vbNewLine & _
+            "<dl>" & vbNewLine
 
-        Print(file3, preStr)
+            Print(file3, preStr)
 
-        '  ------------------------------------------
+            '  ------------------------------------------
 
-        '  本文の読み込み
-        lblStatus.Text = "本文を読み込み中..."
-        Application.DoEvents()
-        str1 = InputString(file2, LOF(file2))
-        str2 = Split(str1, vbNewLine)
-        lblStatus.Text = "本文を書き込み中..."
-        Application.DoEvents()
+            '  本文の読み込み
+            lblStatus.Text = "本文を読み込み中..."
+            Application.DoEvents()
+            str1 = InputString(file2, LOF(file2))
+            str2 = Split(str1, vbNewLine)
+            lblStatus.Text = "本文を書き込み中..."
+            Application.DoEvents()
 
-        '  ------------------------------------------
+            '  ------------------------------------------
 
-        For x = 1 To str2.Length - 1
-            NameAndE_mail = Split(str2(x - 1), "<>")
-            If NameAndE_mail(1) = "" Then
-                preStr = "<dt>" & x & " 名前：<font color=""forestgreen""><b> " & NameAndE_mail(0) & " </b></font>"
-                Print(file3, preStr)
+            For x = 1 To str2.Length - 1
+                NameAndE_mail = Split(str2(x - 1), "<>")
+                If NameAndE_mail(1) = "" Then
+                    preStr = "<dt>" & x & " 名前：<font color=""forestgreen""><b> " & NameAndE_mail(0) & " </b></font>"
+                    Print(file3, preStr)
 
-                preStr = " 投稿日： " & NameAndE_mail(2) & "<br><dd>" & NameAndE_mail(3) & "<br><br><br>" & vbNewLine
-                Print(file3, preStr)
-            Else
-                preStr = "<dt>" & x & " 名前：<a href=""mailto:" & NameAndE_mail(1) & """><b> " & NameAndE_mail(0) & " </b></a>"
-                Print(file3, preStr)
+                    preStr = " 投稿日： " & NameAndE_mail(2) & "<br><dd>" & NameAndE_mail(3) & "<br><br><br>" & vbNewLine
+                    Print(file3, preStr)
+                Else
+                    preStr = "<dt>" & x & " 名前：<a href=""mailto:" & NameAndE_mail(1) & """><b> " & NameAndE_mail(0) & " </b></a>"
+                    Print(file3, preStr)
 
-                preStr = " 投稿日： " & NameAndE_mail(2) & "<br><dd>" & NameAndE_mail(3) & "<br><br><br>" & vbNewLine
-                Print(file3, preStr)
-            End If
+                    preStr = " 投稿日： " & NameAndE_mail(2) & "<br><dd>" & NameAndE_mail(3) & "<br><br><br>" & vbNewLine
+                    Print(file3, preStr)
+                End If
 
-            ProgressBar1.Value = x / (str2.Length - 1) * 100
-        Next
-
-        FileClose(file2)
-        FileClose(file3)
+                ProgressBar1.Value = x / (str2.Length - 1) * 100
+            Next
+        Finally
+            FileClose(file2)
+            FileClose(file3)
+        End Try
 
         lblStatus.Text = "完了"
     End Sub

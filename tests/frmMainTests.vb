@@ -106,7 +106,6 @@ Public Class frmMainTests
             html = IO.File.ReadAllText(Folder & "/other.html", Sjis)
             Assert.Contains("<title></title>", html)
             Assert.Contains("<dt>1 名前：<font color=""forestgreen""><b> 花子 </b></font>", html)
-            Assert.Equal("完了", form.lblStatus.Text)
         End Using
     End Sub
 

@@ -32,25 +32,25 @@ Public Class frmMain
         If dlg.FileName <> "" Then
             txtSourcePath.Text = dlg.FileName
 
-            Dim str1 As String, str2() As String, str3() As String, x As Integer, Path2 As String, filename As String, file1 As Integer
+            Dim contents As String, lines() As String, fields() As String, x As Integer, IdxPath As String, filename As String, inFile As Integer
 
-            Path2 = GetFilePath(txtSourcePath.Text) & "folder.idx"
+            IdxPath = GetFilePath(txtSourcePath.Text) & "folder.idx"
             filename = GetFileName(txtSourcePath.Text)
 
-            file1 = FreeFile()
-            FileOpen(file1, Path2, OpenMode.Binary)
-            str1 = InputString(file1, LOF(file1))
-            str2 = Split(str1, vbNewLine)
+            inFile = FreeFile()
+            FileOpen(inFile, IdxPath, OpenMode.Binary)
+            contents = InputString(inFile, LOF(inFile))
+            lines = Split(contents, vbNewLine)
 
-            For x = 1 To str2.Length - 1
-                str3 = Split(str2(x), Chr(&H1))
-                If str3.Length > 2 AndAlso str3(1) = filename Then
-                    lblStatus.Text = "スレッド タイトル: " & str3(2)
+            For x = 1 To lines.Length - 1
+                fields = Split(lines(x), Chr(&H1))
+                If fields.Length > 2 AndAlso fields(1) = filename Then
+                    lblStatus.Text = "スレッド タイトル: " & fields(2)
                     Exit For
                 End If
             Next
 
-            FileClose(file1)
+            FileClose(inFile)
         End If
     End Sub
 
@@ -104,37 +104,37 @@ Public Class frmMain
         ' *                                                                                 *
         ' ***********************************************************************************
 
-        Dim NameAndE_mail() As String, Path2 As String, filename As String, x As Integer, file2 As Integer, str1 As String, str2() As String, str3() As String, file3 As Integer, Title As String
+        Dim NameAndE_mail() As String, IdxPath As String, filename As String, x As Integer, inFile As Integer, contents As String, lines() As String, fields() As String, outFile As Integer, Title As String
         Dim SourcePath As String = txtSourcePath.Text
         Dim ToPath As String = txtToPath.Text
 
-        Path2 = GetFilePath(SourcePath) & "folder.idx"
+        IdxPath = GetFilePath(SourcePath) & "folder.idx"
         filename = GetFileName(SourcePath)
 
-        file2 = FreeFile()
-        FileOpen(file2, Path2, OpenMode.Binary)
-        str1 = InputString(file2, LOF(file2))
-        str2 = Split(str1, vbNewLine)
+        inFile = FreeFile()
+        FileOpen(inFile, IdxPath, OpenMode.Binary)
+        contents = InputString(inFile, LOF(inFile))
+        lines = Split(contents, vbNewLine)
 
-        For x = 1 To str2.Length - 1
-            str3 = Split(str2(x), Chr(&H1))
-            If str3.Length > 2 AndAlso str3(1) = filename Then
-                Title = str3(2)
+        For x = 1 To lines.Length - 1
+            fields = Split(lines(x), Chr(&H1))
+            If fields.Length > 2 AndAlso fields(1) = filename Then
+                Title = fields(2)
                 Exit For
             End If
         Next
 
-        FileClose(file2)
+        FileClose(inFile)
 
         ' ------------------------------------------
-        FileOpen(file2, SourcePath, OpenMode.Binary)
+        FileOpen(inFile, SourcePath, OpenMode.Binary)
 
         ' ------------------------------------------
 
-        file3 = FreeFile()
+        outFile = FreeFile()
 
         Try
-            FileOpen(file3, ToPath, OpenMode.Output)
+            FileOpen(outFile, ToPath, OpenMode.Output)
 
             lblStatus.Text = "Head 領域を書き込み中..."
             Application.DoEvents()
@@ -147,54 +147,54 @@ Public Class frmMain
                       "<meta http-equiv=""Content-type"" content=""text/html; charset=Shift_JIS"">" & vbNewLine & _
                       "<title>" & Title & "</title></head>" & vbNewLine
 
-            Print(file3, preStr)
+            Print(outFile, preStr)
             lblStatus.Text = "Body 領域を書き込み中..."
             Application.DoEvents()
             preStr = "<body TEXT=""#000000"" BGCOLOR=""#EFEFEF"" link=""#0000FF"" alink=""#FF0000"" vlink=""#660099"">" & vbNewLine & _
                       "<a name=""top""></a>" & vbNewLine & _
                       "<font size=+1 color=""#FF0000"">"
-            Print(file3, preStr)
+            Print(outFile, preStr)
             preStr = Title & "</font>" & vbNewLine & _
                       "<dl>" & vbNewLine & _
                       "</dl>" & vbNewLine & _
                       "<a name=" & Chr(&H22) & "new" & Chr(&H22) & "></a>" & vbNewLine & vbNewLine & _
             "<dl>" & vbNewLine
 
-            Print(file3, preStr)
+            Print(outFile, preStr)
 
             '  ------------------------------------------
 
             '  本文の読み込み
             lblStatus.Text = "本文を読み込み中..."
             Application.DoEvents()
-            str1 = InputString(file2, LOF(file2))
-            str2 = Split(str1, vbNewLine)
+            contents = InputString(inFile, LOF(inFile))
+            lines = Split(contents, vbNewLine)
             lblStatus.Text = "本文を書き込み中..."
             Application.DoEvents()
 
             '  ------------------------------------------
 
-            For x = 1 To str2.Length - 1
-                NameAndE_mail = Split(str2(x - 1), "<>")
+            For x = 1 To lines.Length - 1
+                NameAndE_mail = Split(lines(x - 1), "<>")
                 If NameAndE_mail(1) = "" Then
                     preStr = "<dt>" & x & " 名前：<font color=""forestgreen""><b> " & NameAndE_mail(0) & " </b></font>"
-                    Print(file3, preStr)
+                    Print(outFile, preStr)
 
                     preStr = " 投稿日： " & NameAndE_mail(2) & "<br><dd>" & NameAndE_mail(3) & "<br><br><br>" & vbNewLine
-                    Print(file3, preStr)
+                    Print(outFile, preStr)
                 Else
                     preStr = "<dt>" & x & " 名前：<a href=""mailto:" & NameAndE_mail(1) & """><b> " & NameAndE_mail(0) & " </b></a>"
-                    Print(file3, preStr)
+                    Print(outFile, preStr)
 
                     preStr = " 投稿日： " & NameAndE_mail(2) & "<br><dd>" & NameAndE_mail(3) & "<br><br><br>" & vbNewLine
-                    Print(file3, preStr)
+                    Print(outFile, preStr)
                 End If
 
-                ProgressBar1.Value = x / (str2.Length - 1) * 100
+                ProgressBar1.Value = x / (lines.Length - 1) * 100
             Next
         Finally
-            FileClose(file2)
-            FileClose(file3)
+            FileClose(inFile)
+            FileClose(outFile)
         End Try
 
         lblStatus.Text = "完了"

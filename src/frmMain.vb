@@ -157,7 +157,7 @@ Public Class frmMain
             preStr = Title & "</font>" & vbNewLine & _
                       "<dl>" & vbNewLine & _
                       "</dl>" & vbNewLine & _
-                      "<a name=" & Chr(&H22) & "new" & Chr(&H22) & "></a>" & vbNewLine & vbNewLine & _
+                      "<a name=""new""></a>" & vbNewLine & vbNewLine & _
             "<dl>" & vbNewLine
 
             Print(outFile, preStr)
